@@ -11,7 +11,7 @@ namespace AxDownloadXProLib
     [DesignTimeVisible(true)]
     [System.Windows.Forms.AxHost.ClsidAttribute("{d1a7314e-03bd-40e0-ba6a-f37ab575fecf}")]
     [DefaultEventAttribute("OnGetFileSizeLastModified")]
-    public class AxDownloadX : System.Windows.Forms.AxHost
+    public class AxDownloadX : DownloadXStubs.AxHost
     {
 
         /// <summary>
@@ -23,7 +23,7 @@ namespace AxDownloadXProLib
         /// <summary>
         /// Kept so that DetachSink can disconnect the same connection point that CreateSink opened.
         /// </summary>
-        private System.Windows.Forms.AxHost.ConnectionPointCookie cookie;
+        private DownloadXStubs.AxHost.ConnectionPointCookie cookie;
 
         public AxDownloadX() : 
                 base("d1a7314e-03bd-40e0-ba6a-f37ab575fecf")
@@ -46,7 +46,7 @@ namespace AxDownloadXProLib
                 if (((ocx != null) 
                             && (PropsValid() == true)))
                 {
-                    return System.Windows.Forms.AxHost.GetColorFromOleColor(ocx.BackColor);
+                    return DownloadXStubs.AxHost.GetColorFromOleColor(ocx.BackColor);
                 }
                 else
                 {
@@ -62,7 +62,7 @@ namespace AxDownloadXProLib
                 {
                     // OLE colors are packed integers, matching the UInt32 alias on the attribute.
                     // The conversion must go through AxHost rather than a plain cast.
-                    ocx.BackColor = System.Windows.Forms.AxHost.GetOleColorFromColor(value);
+                    ocx.BackColor = DownloadXStubs.AxHost.GetOleColorFromColor(value);
                 }
             }
         }
@@ -80,7 +80,7 @@ namespace AxDownloadXProLib
                 if (((ocx != null) 
                             && (PropsValid() == true)))
                 {
-                    return System.Windows.Forms.AxHost.GetFontFromIFont(ocx.Font);
+                    return DownloadXStubs.AxHost.GetFontFromIFont(ocx.Font);
                 }
                 else
                 {
@@ -94,7 +94,7 @@ namespace AxDownloadXProLib
                 {
                     // The control expects an IFontDisp, so the managed Font is converted through
                     // AxHost before it is passed across.
-                    ocx.Font = ((stdole.IFontDisp)(System.Windows.Forms.AxHost.GetIFontFromFont(value)));
+                    ocx.Font = ((stdole.IFontDisp)(DownloadXStubs.AxHost.GetIFontFromFont(value)));
                 }
             }
         }
@@ -197,7 +197,7 @@ namespace AxDownloadXProLib
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ColumnsForeColor", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
-                return System.Windows.Forms.AxHost.GetColorFromOleColor(ocx.ColumnsForeColor);
+                return DownloadXStubs.AxHost.GetColorFromOleColor(ocx.ColumnsForeColor);
             }
             set
             {
@@ -205,7 +205,7 @@ namespace AxDownloadXProLib
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ColumnsForeColor", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertySet);
                 }
-                ocx.ColumnsForeColor = System.Windows.Forms.AxHost.GetOleColorFromColor(value);
+                ocx.ColumnsForeColor = DownloadXStubs.AxHost.GetOleColorFromColor(value);
             }
         }
         
@@ -220,7 +220,7 @@ namespace AxDownloadXProLib
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ColumnsBackColor", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertyGet);
                 }
-                return System.Windows.Forms.AxHost.GetColorFromOleColor(ocx.ColumnsBackColor);
+                return DownloadXStubs.AxHost.GetColorFromOleColor(ocx.ColumnsBackColor);
             }
             set
             {
@@ -228,7 +228,7 @@ namespace AxDownloadXProLib
                 {
                     throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ColumnsBackColor", System.Windows.Forms.AxHost.ActiveXInvokeKind.PropertySet);
                 }
-                ocx.ColumnsBackColor = System.Windows.Forms.AxHost.GetOleColorFromColor(value);
+                ocx.ColumnsBackColor = DownloadXStubs.AxHost.GetOleColorFromColor(value);
             }
         }
         
@@ -693,7 +693,7 @@ namespace AxDownloadXProLib
                 this.eventMulticaster = new AxDownloadXEventMulticaster(this);
                 // Depends on ocx having been set by AttachInterfaces first. If ocx is still null,
                 // this constructor throws, the catch below swallows it, and cookie stays null.
-                this.cookie = new System.Windows.Forms.AxHost.ConnectionPointCookie(this.ocx, this.eventMulticaster, typeof(DownloadXProLib._IDownloadXEvents));
+                this.cookie = new DownloadXStubs.AxHost.ConnectionPointCookie(this.ocx, this.eventMulticaster, typeof(DownloadXProLib._IDownloadXEvents));
             }
             catch (System.Exception)
             {

@@ -117,6 +117,70 @@ namespace DownloadXProLib {
     public class DownloadXClass : IDownloadX, DownloadX, _IDownloadXEvents_Event {
 
         /// <summary>
+        /// The properties, like the methods below, have no managed body; each accessor is
+        /// forwarded to the component by the runtime.
+        /// </summary>
+        [global::System.Runtime.InteropServices.DispIdAttribute(-501)]
+        [global::System.Runtime.InteropServices.ComAliasNameAttribute("System.UInt32")]
+        public virtual extern uint BackColor { [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] get; [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] set; }
+
+        [global::System.Runtime.InteropServices.DispIdAttribute(-512)]
+        [global::System.Runtime.InteropServices.ComAliasNameAttribute("stdole.IFontDisp")]
+        public virtual extern global::stdole.IFontDisp Font { [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] [return: global::System.Runtime.InteropServices.MarshalAsAttribute(global::System.Runtime.InteropServices.UnmanagedType.Interface)] get; [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] [param: global::System.Runtime.InteropServices.InAttribute()] [param: global::System.Runtime.InteropServices.MarshalAsAttribute(global::System.Runtime.InteropServices.UnmanagedType.Interface)] set; }
+
+        [global::System.Runtime.InteropServices.DispIdAttribute(-514)]
+        public virtual extern bool Enabled { [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] get; [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] set; }
+
+        [global::System.Runtime.InteropServices.DispIdAttribute(-516)]
+        public virtual extern bool TabStop { [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] get; [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] set; }
+
+        [global::System.Runtime.InteropServices.DispIdAttribute(30)]
+        public virtual extern string Columns { [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] [return: global::System.Runtime.InteropServices.MarshalAsAttribute(global::System.Runtime.InteropServices.UnmanagedType.BStr)] get; [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] [param: global::System.Runtime.InteropServices.InAttribute()] [param: global::System.Runtime.InteropServices.MarshalAsAttribute(global::System.Runtime.InteropServices.UnmanagedType.BStr)] set; }
+
+        [global::System.Runtime.InteropServices.DispIdAttribute(28)]
+        [global::System.Runtime.InteropServices.ComAliasNameAttribute("System.UInt32")]
+        public virtual extern uint ColumnsForeColor { [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] get; [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] set; }
+
+        [global::System.Runtime.InteropServices.DispIdAttribute(29)]
+        [global::System.Runtime.InteropServices.ComAliasNameAttribute("System.UInt32")]
+        public virtual extern uint ColumnsBackColor { [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] get; [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] set; }
+
+        [global::System.Runtime.InteropServices.DispIdAttribute(6)]
+        public virtual extern bool CommonSaveFolder { [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] get; [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] set; }
+
+        [global::System.Runtime.InteropServices.DispIdAttribute(9)]
+        public virtual extern string DownloadSessionTempSubfolder { [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] [return: global::System.Runtime.InteropServices.MarshalAsAttribute(global::System.Runtime.InteropServices.UnmanagedType.BStr)] get; [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] [param: global::System.Runtime.InteropServices.InAttribute()] [param: global::System.Runtime.InteropServices.MarshalAsAttribute(global::System.Runtime.InteropServices.UnmanagedType.BStr)] set; }
+
+        [global::System.Runtime.InteropServices.DispIdAttribute(31)]
+        public virtual extern int ReceiveBufferSize { [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] get; [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] set; }
+
+        [global::System.Runtime.InteropServices.DispIdAttribute(10)]
+        public virtual extern int MinFileSegmentSize { [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] get; [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] set; }
+
+        [global::System.Runtime.InteropServices.DispIdAttribute(11)]
+        public virtual extern int ConcurrentDownloadFileCount { [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] get; [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] set; }
+
+        [global::System.Runtime.InteropServices.DispIdAttribute(12)]
+        public virtual extern bool AutoRemoveCompletedFiles { [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] get; [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] set; }
+
+        [global::System.Runtime.InteropServices.DispIdAttribute(13)]
+        public virtual extern int ConnectionTimeout { [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] get; [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] set; }
+
+        [global::System.Runtime.InteropServices.DispIdAttribute(14)]
+        public virtual extern int RetryWait { [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] get; [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] set; }
+
+        [global::System.Runtime.InteropServices.DispIdAttribute(15)]
+        public virtual extern int RetryCount { [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] get; [global::System.Runtime.CompilerServices.MethodImplAttribute(global::System.Runtime.CompilerServices.MethodImplOptions.InternalCall)] set; }
+
+        public virtual extern event global::DownloadXProLib._IDownloadXEvents_OnGetFileSizeLastModifiedEventHandler OnGetFileSizeLastModified;
+        public virtual extern event global::DownloadXProLib._IDownloadXEvents_OnDownloadCompleteEventHandler OnDownloadComplete;
+        public virtual extern event global::DownloadXProLib._IDownloadXEvents_OnFileDownloadCompleteEventHandler OnFileDownloadComplete;
+        public virtual extern event global::DownloadXProLib._IDownloadXEvents_OnFileDownloadProgressEventHandler OnFileDownloadProgress;
+        public virtual extern event global::DownloadXProLib._IDownloadXEvents_OnFileSegmentDownloadProgressEventHandler OnFileSegmentDownloadProgress;
+        public virtual extern event global::DownloadXProLib._IDownloadXEvents_OnFileDownloadStartEventHandler OnFileDownloadStart;
+        public virtual extern event global::DownloadXProLib._IDownloadXEvents_OnFileDownloadResumeEventHandler OnFileDownloadResume;
+
+        /// <summary>
         /// SpecialName together with the let_ prefix marks this as a by-value property assignment,
         /// not an ordinary method. The font crosses as an IFontDisp interface pointer, not as a
         /// managed Font object.
