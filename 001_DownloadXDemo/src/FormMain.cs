@@ -270,6 +270,7 @@ namespace DownloadXDemo
 
                 int port = 0;
                 if (address.Length > 1) Int32.TryParse(address[1], out port);
+                _defaulProtocolProxySettings[i].Port = port;
 
                 _defaulProtocolProxySettings[i].UserName = dwxFiles.GetProxy(i, (short)ProxyParam.UserName);
                 _defaulProtocolProxySettings[i].Password = dwxFiles.GetProxy(i, (short)ProxyParam.Password);

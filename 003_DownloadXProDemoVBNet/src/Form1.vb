@@ -194,7 +194,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub DownloadX_OnFileDownloadComplete(ByVal sender As Object, ByVal e As AxDownloadXProLib._IDownloadXEvents_OnFileDownloadCompleteEvent)
+    Private Sub DownloadX_OnFileDownloadComplete(ByVal sender As Object, ByVal e As AxDownloadXProLib._IDownloadXEvents_OnFileDownloadCompleteEvent) Handles DownloadX.OnFileDownloadComplete
         If e.result Then
             'file downloaded successfully
         Else
@@ -202,7 +202,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub DownloadX_OnDownloadComplete(ByVal sender As Object, ByVal e As AxDownloadXProLib._IDownloadXEvents_OnDownloadCompleteEvent)
+    Private Sub DownloadX_OnDownloadComplete(ByVal sender As Object, ByVal e As AxDownloadXProLib._IDownloadXEvents_OnDownloadCompleteEvent) Handles DownloadX.OnDownloadComplete
         If e.result Then
             MessageBox.Show("Download completed successfully!", "DownloadX")
             ' The session temp subfolder is cleared only on success; after a failed batch it is
