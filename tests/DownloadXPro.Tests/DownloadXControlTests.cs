@@ -186,5 +186,25 @@ namespace DownloadXPro.Tests
             Assert.True(other.ClearDownloadSessionTempSubfolder());
             Assert.False(Directory.Exists(Path.Combine(Path.GetTempPath(), session)));
         }
+
+        [Fact]
+        public void TheEventProviderConnectsToTheControlsConnectionPointUntilDisposed()
+        {
+            DownloadXProLib._IDownloadXEvents_EventProvider provider = new DownloadXProLib._IDownloadXEvents_EventProvider(control.GetOcx());
+            DownloadXProLib._IDownloadXEvents_Event providerEvents = provider;
+            List<string> seen = new List<string>();
+            providerEvents.OnFileDownloadComplete += (id, result) => seen.Add("file " + id + " " + result);
+            providerEvents.OnDownloadComplete += result => seen.Add("all " + result);
+            int id0 = Add("p.bin", TestServer.Content(20000));
+            Assert.True(control.Download());
+            Assert.True(Ui.WaitFor(() => seen.Count == 2));
+            Assert.Equal(new[] { "file " + id0 + " True", "all True" }, seen);
+
+            provider.Dispose();
+            File.Delete(Path.Combine(folder, "p.bin"));
+            Assert.True(control.Download());
+            Assert.True(Ui.WaitFor(() => events.Count(e => e == "all True") == 2));
+            Assert.Equal(2, seen.Count);
+        }
     }
 }

@@ -95,7 +95,8 @@ namespace DownloadXPro.Tests
             {
                 byte[] body = Encoding.ASCII.GetBytes("Not Found");
                 Write(stream, "HTTP/1.1 404 Not Found\r\nContent-Length: " + body.Length + "\r\n\r\n");
-                stream.Write(body, 0, body.Length);
+                if (method != "HEAD")
+                    stream.Write(body, 0, body.Length);
                 return;
             }
 
