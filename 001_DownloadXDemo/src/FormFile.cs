@@ -164,10 +164,11 @@ namespace DownloadXDemo
 
         private void btnOK_Click(object sender, EventArgs e)
         {
-            // A URL already in the list is refused; the dialog stays open for another one.
+            // A URL already in the list is refused, compared as the control stores it (trimmed);
+            // the dialog stays open for another one.
             foreach (DownloadListItem item in _list)
             {
-                if (_control.GetFileInfo(item.FileId, (short)FileProperty.URL) == txtFileURL.Text)
+                if (_control.GetFileInfo(item.FileId, (short)FileProperty.URL) == txtFileURL.Text.Trim())
                 {
                     MessageBox.Show(this, "The file is already in the list.", "DXDC", MessageBoxButtons.OK, MessageBoxIcon.Warning);
                     return;

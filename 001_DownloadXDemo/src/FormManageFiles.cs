@@ -30,8 +30,9 @@ namespace DownloadXDemo
             _items = items;
             _control = control;
 
-            foreach (DownloadListItem item in _items)
-                clbFiles.Items.Add(item.FileName);
+            // The rows themselves are listed, so that a tick names one row even where two share a name.
+            clbFiles.DisplayMember = "FileName";
+            clbFiles.Items.AddRange(_items.ToArray());
         }
 
         private void InitializeComponent()

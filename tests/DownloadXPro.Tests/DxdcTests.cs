@@ -171,7 +171,7 @@ namespace DownloadXPro.Tests
         {
             string url = server.Add("a.bin", TestServer.Content(10));
             AddFile(url);
-            foreach (string refused in new[] { url, "no address" })
+            foreach (string refused in new[] { " " + url, "no address" })
             {
                 List<string> boxes = null;
                 bool stayedOpen = false;
@@ -183,7 +183,7 @@ namespace DownloadXPro.Tests
                     Find<Button>(d, "btnCancel").PerformClick();
                 });
                 Menu("miAddFile");
-                Assert.Equal(refused == url ? "The file is already in the list." : Control.GetLastErrorDesc(), boxes.Single());
+                Assert.Equal(refused.Trim() == url ? "The file is already in the list." : Control.GetLastErrorDesc(), boxes.Single());
                 Assert.True(stayedOpen);
             }
             Assert.Single(Items);
@@ -288,7 +288,7 @@ namespace DownloadXPro.Tests
         [Fact]
         public void ManageFilesRemovesTheCheckedFilesAndRestacksTheRows()
         {
-            foreach (string name in new[] { "a.bin", "b.bin", "c.bin" })
+            foreach (string name in new[] { "a.bin", "sub/a.bin", "c.bin" })
                 AddFile(server.Add(name, TestServer.Content(10)));
             int removed = Items[1].FileId;
             Answer<FormManageFiles>(d =>
