@@ -576,7 +576,11 @@ namespace DownloadXStubs
             try
             {
                 if (File.Exists(t.Target))
+                {
+                    f.Size = new FileInfo(t.Target).Length;
+                    f.Segments = new[] { new Segment { Length = f.Size, Done = f.Size } };
                     throw new DownloadException(FileAlreadyExists, "The file " + t.Target + " already exists.");
+                }
                 Directory.CreateDirectory(SessionFolder);
                 if (f.Segments == null)
                     Plan(t);
@@ -830,13 +834,13 @@ namespace DownloadXStubs
 
         /// <summary>
         /// The end of a file's transfer, on the UI thread. A file whose target already existed ends
-        /// Failed with FILE_ALREADY_EXISTS.
+        /// Completed with the size on disk, yet reports FILE_ALREADY_EXISTS and no success.
         /// </summary>
         private void Finish(Transfer t, int code, string desc)
         {
             FileEntry f = t.File;
             active.Remove(t);
-            f.Status = code == 0 ? Completed : Failed;
+            f.Status = code == 0 || code == FileAlreadyExists ? Completed : Failed;
             f.Time = t.TimeBefore + t.Watch.Elapsed.TotalSeconds;
             allSucceeded &= code == 0;
             RefreshRow(f);

@@ -179,7 +179,8 @@ namespace DownloadXPro.Tests
             other.StopDownload();
             Assert.Equal("2", other.GetFileInfo(-1, 7));
             Assert.Equal(server.BaseUrl + "slow.bin", other.GetFileInfo(slow, 0));
-            Assert.Equal("4", other.GetFileInfo(there, 2));
+            Assert.Equal("3", other.GetFileInfo(there, 2));
+            Assert.Equal("3", other.GetFileInfo(there, 4));
             Assert.True(other.RemoveFile(there));
             Assert.Equal("-2", other.GetFileInfo(there, 0));
             Assert.Equal("1", other.GetFileInfo(-1, 7));

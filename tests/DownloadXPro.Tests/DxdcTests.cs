@@ -234,7 +234,7 @@ namespace DownloadXPro.Tests
             string missing = server.BaseUrl + "missing.bin";
             AddFile(missing);
             AddFile(server.Add("here.bin", TestServer.Content(10)));
-            File.WriteAllText(Path.Combine(directory, "here.bin"), "");
+            File.WriteAllText(Path.Combine(directory, "here.bin"), "old");
 
             List<string> boxes = Ui.AnswerMessageBoxes(() =>
             {
@@ -243,7 +243,8 @@ namespace DownloadXPro.Tests
             }, 1);
 
             Assert.Equal(FileDownloadState.Failed, Items[0].DownloadState);
-            Assert.Equal(FileDownloadState.Failed, Items[1].DownloadState);
+            Assert.Equal(FileDownloadState.Completed, Items[1].DownloadState);
+            Assert.Equal(3, Items[1].FileDownloadedSize);
             string box = Assert.Single(boxes);
             Assert.StartsWith("File download failed: ", box);
             Assert.Contains("404", box);
