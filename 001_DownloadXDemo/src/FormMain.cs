@@ -741,7 +741,7 @@ namespace DownloadXDemo
                     file.DownloadState = (FileDownloadState)Convert.ToInt32(dwxFiles.GetFileInfo(e.fileId, (short)FileProperty.Status));
 
                     //DownloadedSize is not updated when downloading a file that is already on disk
-                    if (file.FileSize > 0 && dwxFiles.GetLastError() != (int)Errors.FILE_ALREADY_EXISTS)
+                    if (file.FileSize > 0 && dwxFiles.GetLastError() == (int)Errors.FILE_ALREADY_EXISTS)
                         file.FileDownloadedSize = file.FileSize;
                     else
                         file.FileDownloadedSize = Convert.ToInt64(dwxFiles.GetFileInfo(e.fileId, (short)FileProperty.DownloadedSize));

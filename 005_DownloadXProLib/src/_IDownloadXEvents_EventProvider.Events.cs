@@ -51,12 +51,16 @@ namespace DownloadXProLib
             remove { remove_OnFileDownloadResume(value); }
         }
 
-#pragma warning disable 465
+        ~_IDownloadXEvents_EventProvider()
+        {
+            Disconnect();
+        }
+
         /// <summary>
-        /// Called by Dispose: unadvises every sink that is still connected and releases the
-        /// connection point, so that the next add starts again with Init.
+        /// Called by Dispose and the finalizer: unadvises every sink that is still connected and
+        /// releases the connection point, so that the next add starts again with Init.
         /// </summary>
-        public void Finalize()
+        private void Disconnect()
         {
             lock (this)
             {
@@ -74,6 +78,5 @@ namespace DownloadXProLib
                 m_aEventSinkHelpers = null;
             }
         }
-#pragma warning restore 465
     }
 }

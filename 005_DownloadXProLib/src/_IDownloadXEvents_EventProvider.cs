@@ -442,7 +442,7 @@ namespace DownloadXProLib
 
         public void Dispose()
         {
-            this.Finalize();
+            this.Disconnect();
             GC.SuppressFinalize(this);
         }
     }
