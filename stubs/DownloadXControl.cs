@@ -697,8 +697,10 @@ namespace DownloadXStubs
                 http.AddRange(s.Done);
             using (WebResponse response = request.GetResponse())
             using (Stream input = response.GetResponseStream())
-            using (FileStream output = new FileStream(PartPath(f.Id, index), FileMode.Append))
+            using (FileStream output = new FileStream(PartPath(f.Id, index), FileMode.OpenOrCreate))
             {
+                // Opened at its end rather than in append mode, which could not cut the part below.
+                output.Seek(0, SeekOrigin.End);
                 if (http != null && ranged && ((HttpWebResponse)response).StatusCode != HttpStatusCode.PartialContent)
                 {
                     // The server sends the whole file: only a file of one part can take it from the start.

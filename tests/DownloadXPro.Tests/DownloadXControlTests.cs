@@ -134,6 +134,24 @@ namespace DownloadXPro.Tests
         }
 
         [Fact]
+        public void AResumeThatGetsTheWholeFileStartsThePartOver()
+        {
+            byte[] data = TestServer.Content(1000000);
+            server.ChunkDelay = 20;
+            server.IgnoreRanges = true;
+            int id = Add("whole.bin", data);
+            Assert.True(control.Download());
+            Assert.True(Ui.WaitFor(() => long.Parse(control.GetFileInfo(id, 4)) > 100000));
+
+            control.StopDownload();
+            server.ChunkDelay = 0;
+            Assert.True(control.ResumeDownload());
+            Assert.True(Ui.WaitFor(() => events.Count(e => e.StartsWith("all ")) == 2));
+            Assert.Equal("all True", events.Last());
+            Assert.Equal(data, File.ReadAllBytes(Path.Combine(folder, "whole.bin")));
+        }
+
+        [Fact]
         public void AMissingFileFailsWithTheServersAnswer()
         {
             int id = control.AddFile(server.BaseUrl + "missing.bin", "-1", "", folder, 1, "", "", "", 0);

@@ -20,6 +20,8 @@ namespace DownloadXPro.Tests
         private volatile bool stopped;
 
         public int ChunkDelay { get; set; }
+        /// <summary>Answers a range request with the whole file, as a server without ranges does.</summary>
+        public bool IgnoreRanges { get; set; }
         public int RangeRequests;
 
         public TestServer()
@@ -74,7 +76,7 @@ namespace DownloadXPro.Tests
                         string line;
                         while (!string.IsNullOrEmpty(line = reader.ReadLine()))
                         {
-                            if (line.StartsWith("Range:", StringComparison.OrdinalIgnoreCase))
+                            if (line.StartsWith("Range:", StringComparison.OrdinalIgnoreCase) && !IgnoreRanges)
                                 range = line.Substring(6).Trim();
                         }
                         string[] parts = requestLine.Split(' ');
