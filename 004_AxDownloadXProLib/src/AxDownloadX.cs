@@ -6,7 +6,7 @@ namespace AxDownloadXProLib
     
     
     /// <summary>
-    /// 为 AxHost 创建的包装器类同 ActiveX 控件 DownloadXPro 1.0 Ativex Control Object Type Library 一起工作。
+    /// The AxHost wrapper class that works with the ActiveX control of the DownloadXPro 1.0 Ativex Control Object Type Library.
     /// </summary>
     [DesignTimeVisible(true)]
     [System.Windows.Forms.AxHost.ClsidAttribute("{d1a7314e-03bd-40e0-ba6a-f37ab575fecf}")]
@@ -463,9 +463,7 @@ namespace AxDownloadXProLib
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("Download", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool result = default(bool);
-            result = this.ocx.Download();
-            return result;
+            return this.ocx.Download();
         }
         
         public virtual void StopDownload()
@@ -483,9 +481,7 @@ namespace AxDownloadXProLib
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ResumeDownload", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool result = default(bool);
-            result = this.ocx.ResumeDownload();
-            return result;
+            return this.ocx.ResumeDownload();
         }
         
         /// <summary>
@@ -498,9 +494,7 @@ namespace AxDownloadXProLib
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetFileInfo", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string result = default(string);
-            result = this.ocx.GetFileInfo(fileId, field);
-            return result;
+            return this.ocx.GetFileInfo(fileId, field);
         }
         
         public virtual string GetFileSegmentInfo(int fileId, int segmentIndex, short field)
@@ -509,9 +503,7 @@ namespace AxDownloadXProLib
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetFileSegmentInfo", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string result = default(string);
-            result = this.ocx.GetFileSegmentInfo(fileId, segmentIndex, field);
-            return result;
+            return this.ocx.GetFileSegmentInfo(fileId, segmentIndex, field);
         }
         
         /// <summary>
@@ -524,9 +516,7 @@ namespace AxDownloadXProLib
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("SetProxy", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool result = default(bool);
-            result = this.ocx.SetProxy(protocolId, proxyServer, proxyUserName, proxyPassword, method);
-            return result;
+            return this.ocx.SetProxy(protocolId, proxyServer, proxyUserName, proxyPassword, method);
         }
         
         public virtual string GetProxy(short protocolId, short field)
@@ -535,9 +525,7 @@ namespace AxDownloadXProLib
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetProxy", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string result = default(string);
-            result = this.ocx.GetProxy(protocolId, field);
-            return result;
+            return this.ocx.GetProxy(protocolId, field);
         }
         
         public virtual void SetProgressBar(bool visible, int topMargin, int height)
@@ -555,9 +543,7 @@ namespace AxDownloadXProLib
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetProgressBar", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int result = default(int);
-            result = this.ocx.GetProgressBar(field);
-            return result;
+            return this.ocx.GetProgressBar(field);
         }
         
         /// <summary>
@@ -569,9 +555,7 @@ namespace AxDownloadXProLib
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("AddLicense", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool result = default(bool);
-            result = this.ocx.AddLicense(license);
-            return result;
+            return this.ocx.AddLicense(license);
         }
         
         public virtual void SetColumn(short columnId, string headerText, int width)
@@ -589,9 +573,7 @@ namespace AxDownloadXProLib
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetColumn", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string result = default(string);
-            result = this.ocx.GetColumn(columnId, field);
-            return result;
+            return this.ocx.GetColumn(columnId, field);
         }
         
         public virtual int GetLastError()
@@ -600,9 +582,7 @@ namespace AxDownloadXProLib
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetLastError", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int result = default(int);
-            result = this.ocx.GetLastError();
-            return result;
+            return this.ocx.GetLastError();
         }
         
         public virtual string GetLastErrorDesc()
@@ -611,9 +591,7 @@ namespace AxDownloadXProLib
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetLastErrorDesc", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            string result = default(string);
-            result = this.ocx.GetLastErrorDesc();
-            return result;
+            return this.ocx.GetLastErrorDesc();
         }
         
         /// <summary>
@@ -640,9 +618,7 @@ namespace AxDownloadXProLib
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("AddFile", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            int result = default(int);
-            result = this.ocx.AddFile(url, fileSize, displayFileName, savePath, segmentCount, referer, userName, password, options);
-            return result;
+            return this.ocx.AddFile(url, fileSize, displayFileName, savePath, segmentCount, referer, userName, password, options);
         }
         
         public virtual bool RemoveFile(int fileId)
@@ -651,9 +627,7 @@ namespace AxDownloadXProLib
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("RemoveFile", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool result = default(bool);
-            result = this.ocx.RemoveFile(fileId);
-            return result;
+            return this.ocx.RemoveFile(fileId);
         }
         
         public virtual bool ClearFiles()
@@ -662,9 +636,7 @@ namespace AxDownloadXProLib
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ClearFiles", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool result = default(bool);
-            result = this.ocx.ClearFiles();
-            return result;
+            return this.ocx.ClearFiles();
         }
         
         public virtual bool ClearDownloadSessionTempSubfolder()
@@ -673,9 +645,7 @@ namespace AxDownloadXProLib
             {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("ClearDownloadSessionTempSubfolder", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            bool result = default(bool);
-            result = this.ocx.ClearDownloadSessionTempSubfolder();
-            return result;
+            return this.ocx.ClearDownloadSessionTempSubfolder();
         }
         #endregion
         #region "Attach"
