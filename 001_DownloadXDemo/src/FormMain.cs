@@ -33,7 +33,7 @@ namespace DownloadXDemo
         private Point _headerButtonsLocation = Point.Empty;
         private Point _footerButtonsLocation = Point.Empty;
         private Point _mouseCaptureLocation = Point.Empty;
-        private ProxySettings[] _defaulProtocolProxySettings = new ProxySettings[] { new ProxySettings(), new ProxySettings(), new ProxySettings(), new ProxySettings() };
+        private ProxySettings[] _defaultProtocolProxySettings = new ProxySettings[] { new ProxySettings(), new ProxySettings(), new ProxySettings(), new ProxySettings() };
 
         private bool _isDownloadInProgress = false;
         private bool _resumeDownload = true;
@@ -266,24 +266,24 @@ namespace DownloadXDemo
                 // The control returns the proxy as "host:port"; a missing port leaves port at 0,
                 // and a string without ':' gives a one-element array holding only the host.
                 string[] address = dwxFiles.GetProxy(i, (short)ProxyParam.HostPort).Split(new char[] { ':' });
-                _defaulProtocolProxySettings[i].Host = address.Length > 0 ? address[0] : "";
+                _defaultProtocolProxySettings[i].Host = address.Length > 0 ? address[0] : "";
 
                 int port = 0;
                 if (address.Length > 1) Int32.TryParse(address[1], out port);
-                _defaulProtocolProxySettings[i].Port = port;
+                _defaultProtocolProxySettings[i].Port = port;
 
-                _defaulProtocolProxySettings[i].UserName = dwxFiles.GetProxy(i, (short)ProxyParam.UserName);
-                _defaulProtocolProxySettings[i].Password = dwxFiles.GetProxy(i, (short)ProxyParam.Password);
+                _defaultProtocolProxySettings[i].UserName = dwxFiles.GetProxy(i, (short)ProxyParam.UserName);
+                _defaultProtocolProxySettings[i].Password = dwxFiles.GetProxy(i, (short)ProxyParam.Password);
 
-                int Method = 0;
-                Int32.TryParse(dwxFiles.GetProxy(i, (short)ProxyParam.Method), out Method);
+                int method = 0;
+                Int32.TryParse(dwxFiles.GetProxy(i, (short)ProxyParam.Method), out method);
 
-                _defaulProtocolProxySettings[i].Method = Method;
+                _defaultProtocolProxySettings[i].Method = method;
             }
 
             // Pushes the settings just read back into the control through the same path the proxy
             // dialog uses, so both start from one state.
-            FormProxySettings proxySettings = new FormProxySettings(_defaulProtocolProxySettings, dwxFiles);
+            FormProxySettings proxySettings = new FormProxySettings(_defaultProtocolProxySettings, dwxFiles);
             proxySettings.ApplyProxySettings();
         }
 
@@ -682,7 +682,7 @@ namespace DownloadXDemo
         {
             if (!_isDownloadInProgress)
             {
-                FormProxySettings frmProxy = new FormProxySettings(_defaulProtocolProxySettings, dwxFiles);
+                FormProxySettings frmProxy = new FormProxySettings(_defaultProtocolProxySettings, dwxFiles);
                 frmProxy.ShowDialog(this);
             }
         }
@@ -722,7 +722,7 @@ namespace DownloadXDemo
                 if (file.FileId == e.fileId)
                 {
                     file.FileDownloadedSize = Convert.ToInt64(e.downloadedSize);
-                    file.Rate = Convert.ToDouble(e.rate);
+                    file.Rate = e.rate;
                     // Negative remaining time means unknown and is shown as zero.
                     file.RemainTime = e.remainTime < 0 ? TimeSpan.Zero : new TimeSpan(0, 0, e.remainTime);
                     break;

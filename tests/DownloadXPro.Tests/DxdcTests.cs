@@ -341,7 +341,7 @@ namespace DownloadXPro.Tests
             Assert.Equal("1", Control.GetProxy(0, (short)ProxyParam.Method));
             Assert.Equal("ftp.proxy", Control.GetProxy(2, (short)ProxyParam.HostPort));
             Assert.Equal("4", Control.GetProxy(2, (short)ProxyParam.Method));
-            Assert.Equal(8080, Field<ProxySettings[]>("_defaulProtocolProxySettings")[0].Port);
+            Assert.Equal(8080, Field<ProxySettings[]>("_defaultProtocolProxySettings")[0].Port);
         }
 
         [Fact]
