@@ -51,12 +51,12 @@ Public Class Form1
 
     Private Sub btnColumnUp_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnColumnUp.Click
         If (Not (lbCurrentColumns.SelectedItem Is Nothing) And (lbCurrentColumns.SelectedIndex > 0)) Then
-            Dim item1 As ListBoxItem = DirectCast(lbCurrentColumns.SelectedItem, ListBoxItem)
+            Dim item As ListBoxItem = DirectCast(lbCurrentColumns.SelectedItem, ListBoxItem)
             Dim index As Integer = lbCurrentColumns.SelectedIndex
             ' Remove first, then insert one above. With A, B, C and B selected at 1, removal gives
             ' A, C and inserting at 0 gives B, A, C.
             lbCurrentColumns.Items.Remove(lbCurrentColumns.SelectedItem)
-            lbCurrentColumns.Items.Insert(index - 1, item1)
+            lbCurrentColumns.Items.Insert(index - 1, item)
             lbCurrentColumns.SelectedIndex = index - 1
             RefreshColumns()
         End If
@@ -64,12 +64,12 @@ Public Class Form1
 
     Private Sub btnColumnDown_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnColumnDown.Click
         If (Not (lbCurrentColumns.SelectedItem Is Nothing) And (lbCurrentColumns.SelectedIndex < lbCurrentColumns.Items.Count - 1)) Then
-            Dim item1 As ListBoxItem = DirectCast(lbCurrentColumns.SelectedItem, ListBoxItem)
+            Dim item As ListBoxItem = DirectCast(lbCurrentColumns.SelectedItem, ListBoxItem)
             Dim index As Integer = lbCurrentColumns.SelectedIndex
             ' After removal the following item moves into the old index, so inserting at index + 1
             ' puts this one after it. With A, B, C and B selected, the result is A, C, B.
             lbCurrentColumns.Items.Remove(lbCurrentColumns.SelectedItem)
-            lbCurrentColumns.Items.Insert(index + 1, item1)
+            lbCurrentColumns.Items.Insert(index + 1, item)
             lbCurrentColumns.SelectedIndex = index + 1
             RefreshColumns()
         End If
@@ -80,8 +80,8 @@ Public Class Form1
 
         ' Ids are joined in list order. For example, 0, 3 and 8 give "0;3;8" once the trailing
         ' separator is cut.
-        For Each item1 As ListBoxItem In lbCurrentColumns.Items
-            columns &= item1.Id & ";"
+        For Each item As ListBoxItem In lbCurrentColumns.Items
+            columns &= item.Id & ";"
         Next
 
         ' An empty list leaves the string empty, and that empty string is still passed to the
@@ -124,20 +124,19 @@ Public Class Form1
         txtProxyPassword.Text = ""
         cmbProxyMethod.Items.Clear()
 
-        ' HTTP and HTTPS, ids 0 and 1, get the HTTP methods. All other protocols get the FTP
-        ' methods.
-        If (DirectCast(cmbProxyProtocol.SelectedItem, ListBoxItem).Id = 0 Or DirectCast(cmbProxyProtocol.SelectedItem, ListBoxItem).Id = 1) Then
-            cmbProxyMethod.Items.Add(New ListBoxItem(0, "Standard"))
-            cmbProxyMethod.Items.Add(New ListBoxItem(1, "HTTP CONNECT (tunneling)"))
+        ' HTTP and HTTPS get the HTTP methods. All other protocols get the FTP methods.
+        If (DirectCast(cmbProxyProtocol.SelectedItem, ListBoxItem).Id = DownloadXProLib.HTTPProtocols.ptHTTP Or DirectCast(cmbProxyProtocol.SelectedItem, ListBoxItem).Id = DownloadXProLib.HTTPProtocols.ptHTTPS) Then
+            cmbProxyMethod.Items.Add(New ListBoxItem(DownloadXProLib.HTTPProxyMethods.httpproxymethodStandard, "Standard"))
+            cmbProxyMethod.Items.Add(New ListBoxItem(DownloadXProLib.HTTPProxyMethods.httpproxymethodHTTPTunnel, "HTTP CONNECT (tunneling)"))
         Else
-            cmbProxyMethod.Items.Add(New ListBoxItem(0, "SITE host"))
-            cmbProxyMethod.Items.Add(New ListBoxItem(1, "USER userName@host"))
-            cmbProxyMethod.Items.Add(New ListBoxItem(2, "USER with login"))
-            cmbProxyMethod.Items.Add(New ListBoxItem(3, "USER/PASS/ACCT"))
-            cmbProxyMethod.Items.Add(New ListBoxItem(4, "OPEN host"))
-            cmbProxyMethod.Items.Add(New ListBoxItem(5, "USER proxyUserName@host"))
-            cmbProxyMethod.Items.Add(New ListBoxItem(6, "USER/USER"))
-            cmbProxyMethod.Items.Add(New ListBoxItem(7, "USER userName@proxyUserName@host"))
+            cmbProxyMethod.Items.Add(New ListBoxItem(DownloadXProLib.FTPProxyMethods.ftpproxymethodSITE, "SITE host"))
+            cmbProxyMethod.Items.Add(New ListBoxItem(DownloadXProLib.FTPProxyMethods.ftpproxymethodUSER_atHost, "USER userName@host"))
+            cmbProxyMethod.Items.Add(New ListBoxItem(DownloadXProLib.FTPProxyMethods.ftpproxymethodUSERLogin, "USER with login"))
+            cmbProxyMethod.Items.Add(New ListBoxItem(DownloadXProLib.FTPProxyMethods.ftpproxymethodUSERPASSACCT, "USER/PASS/ACCT"))
+            cmbProxyMethod.Items.Add(New ListBoxItem(DownloadXProLib.FTPProxyMethods.ftpproxymethodOPEN, "OPEN host"))
+            cmbProxyMethod.Items.Add(New ListBoxItem(DownloadXProLib.FTPProxyMethods.ftpproxymethodUSERProxy_atHost, "USER proxyUserName@host"))
+            cmbProxyMethod.Items.Add(New ListBoxItem(DownloadXProLib.FTPProxyMethods.ftpproxymethodUSER_USER, "USER/USER"))
+            cmbProxyMethod.Items.Add(New ListBoxItem(DownloadXProLib.FTPProxyMethods.ftpproxymethodUSER_atProxy_atHost, "USER userName@proxyUserName@host"))
         End If
 
         cmbProxyMethod.SelectedIndex = 0
