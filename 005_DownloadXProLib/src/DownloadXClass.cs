@@ -7,7 +7,7 @@ namespace DownloadXProLib {
     /// ClassInterfaceType.None means COM sees only the _IDownloadXEvents interface and no class
     /// interface for this type.
     /// </summary>
-    [global::System.Runtime.InteropServices.TypeLibTypeAttribute(((short)(16)))]
+    [global::System.Runtime.InteropServices.TypeLibTypeAttribute(16)]
     [global::System.Runtime.InteropServices.ClassInterfaceAttribute(global::System.Runtime.InteropServices.ClassInterfaceType.None)]
     public sealed class _IDownloadXEvents_SinkHelper : _IDownloadXEvents {
 
@@ -109,7 +109,7 @@ namespace DownloadXProLib {
     /// ComSourceInterfaces string is a null-separated list of event interface names and must end
     /// with a double null.
     /// </summary>
-    [global::System.Runtime.InteropServices.TypeLibTypeAttribute(((short)(2)))]
+    [global::System.Runtime.InteropServices.TypeLibTypeAttribute(2)]
     [global::System.Runtime.InteropServices.ComSourceInterfacesAttribute("DownloadXProLib._IDownloadXEvents\0\0")]
     [global::System.Runtime.InteropServices.GuidAttribute("D1A7314E-03BD-40E0-BA6A-F37AB575FECF")]
     [global::System.Runtime.InteropServices.ComImportAttribute()]

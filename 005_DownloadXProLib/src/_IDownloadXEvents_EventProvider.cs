@@ -26,12 +26,11 @@ namespace DownloadXProLib
         {
             IConnectionPoint pCP = null;
             // Interface ID of the event interface whose connection point is requested.
-            Guid riid = new Guid(new byte[]
-			{ 127, 15, 183, 203, 198, 201, 186, 74, 178, 201, 150, 17, 210, 112, 96, 205 });
+            Guid riid = typeof(_IDownloadXEvents).GUID;
             // A failure here throws before either field is set, so m_ConnectionPoint stays null
             // and the next add retries Init.
             this.m_ConnectionPointContainer.FindConnectionPoint(ref riid, out pCP);
-            this.m_ConnectionPoint = (IConnectionPoint)pCP;
+            this.m_ConnectionPoint = pCP;
             this.m_aEventSinkHelpers = new ArrayList();
         }
 
